@@ -1,24 +1,25 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' Entry points of FldPack.DLL. Every string is marshalled as an ANSI BSTR, so characters outside
-''' the current code page cannot survive the call.
+''' Entry points of FldPack.DLL. Every string is marshalled as ANSI, as a BSTR or, on the routines
+''' that Form1 calls, as a char pointer (LPStr), so characters outside the current code page cannot
+''' survive the call.
 ''' </summary>
 Module FldPack
 
     Private dummy As Integer
 
-    Declare Function FP_Password Lib "FldPack.DLL" Alias "FP_Password" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef Password As String) As Long
+    Declare Function FP_Password Lib "FldPack.DLL" Alias "FP_Password" (<MarshalAs(UnmanagedType.LPStr)> ByRef Password As String) As Long
 
     ''' <summary>
     ''' Long here is a 64-bit integer, and ByRef passes a pointer to it. Changing any parameter type
     ''' or ByRef/ByVal changes what the native routine receives.
     ''' </summary>
-    Declare Function P_REPLACE Lib "FldPack.DLL" Alias "P_REPLACE" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef NewFieldData As String) As String
-    Declare Function P_INSERT Lib "FldPack.DLL" Alias "P_INSERT" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef NewFieldData As String) As String
-    Declare Function P_DELETE Lib "FldPack.DLL" Alias "P_DELETE" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long) As String
-    Declare Function P_EXTRACT Lib "FldPack.DLL" Alias "P_EXTRACT" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long) As String
-    Declare Function P_SET_DLMS Lib "FldPack.DLL" Alias "P_SET_DLMS" (<MarshalAs(UnmanagedType.AnsiBStr)> ByRef Am As String, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef Vm As String, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef Svm As String) As Long
+    Declare Function P_REPLACE Lib "FldPack.DLL" Alias "P_REPLACE" (<MarshalAs(UnmanagedType.LPStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long, <MarshalAs(UnmanagedType.LPStr)> ByRef NewFieldData As String) As String
+    Declare Function P_INSERT Lib "FldPack.DLL" Alias "P_INSERT" (<MarshalAs(UnmanagedType.LPStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long, <MarshalAs(UnmanagedType.LPStr)> ByRef NewFieldData As String) As String
+    Declare Function P_DELETE Lib "FldPack.DLL" Alias "P_DELETE" (<MarshalAs(UnmanagedType.LPStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long) As String
+    Declare Function P_EXTRACT Lib "FldPack.DLL" Alias "P_EXTRACT" (<MarshalAs(UnmanagedType.LPStr)> ByRef SourceString As String, ByRef nAm As Long, ByRef nVm As Long, ByRef nSvm As Long) As String
+    Declare Function P_SET_DLMS Lib "FldPack.DLL" Alias "P_SET_DLMS" (<MarshalAs(UnmanagedType.LPStr)> ByRef Am As String, <MarshalAs(UnmanagedType.LPStr)> ByRef Vm As String, <MarshalAs(UnmanagedType.LPStr)> ByRef Svm As String) As Long
 
     ''' <summary>
     ''' ByRef strings may be rewritten by the native routine, and the caller's variable then holds

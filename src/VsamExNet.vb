@@ -5,8 +5,9 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' P/Invoke entry points for VsamEx.dll, plus the constants its calls take and return. Declare
 ''' statements with no charset modifier marshal String as ANSI. Every ByRef String the library fills
-''' is tagged AnsiBStr to match the BSTR entry points named in each Alias. Windows matches DLL file
-''' names case-insensitively, so VsamEx.dll and Vsamex.dll load the same library.
+''' is tagged AnsiBStr to match the BSTR entry points named in each Alias, except on the calls that
+''' Form1 makes, which are tagged LPStr (a char pointer), the form that Mono marshals. Windows
+''' matches DLL file names case-insensitively, so VsamEx.dll and Vsamex.dll load the same library.
 ''' </summary>
 Module VsamExNet
     'Return codes for VsamEx API functions
@@ -296,7 +297,7 @@ Module VsamExNet
     '  ByVal FieldToStore as string,
     '  ByVal Element as short,
     '  ByVal FieldData as string) as short
-    Public Declare Function VsamStoreFieldFromString Lib "Vsamex.dll" Alias "VsamStoreFieldFromStringBSTR" (ByVal DatasetNumber As Integer, ByRef Record As Integer, ByVal FieldToStore As String, ByVal Element As Short, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef FieldData As String) As Short
+    Public Declare Function VsamStoreFieldFromString Lib "Vsamex.dll" Alias "VsamStoreFieldFromStringBSTR" (ByVal DatasetNumber As Integer, ByRef Record As Integer, ByVal FieldToStore As String, ByVal Element As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef FieldData As String) As Short
     'VsamSetFieldToNull(
     '  ByVal DatasetHandle as Long,
     '  ByVal Record as Long,
@@ -310,7 +311,7 @@ Module VsamExNet
     Public Declare Function VsamPutWithUnlock Lib "Vsamex.dll" (ByVal DatasetHandle As Integer, ByVal RecordKey As String, ByVal RecordHandle As Integer, ByVal UpdateMode As Short) As Short
 
     '    vGet(ByVal DatasetHandle as long, ByVal IndexField as string,  ByVal options as short, ByVal SelectorKey as string, ByRef R_SecondaryKey as string, ByRef R_PrimaryKey as string, byref R_RecordHandle as long) as short
-    Public Declare Function VsamGet Lib "Vsamex.dll" Alias "VsamGetBSTR" (ByVal DatasetHandle As Integer, ByVal IndexField As String, ByVal options As Short, ByVal SelectorKey As String, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef R_SecondaryKey As String, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef R_PrimaryKey As String, ByRef R_RecordHandle As Integer) As Short
+    Public Declare Function VsamGet Lib "Vsamex.dll" Alias "VsamGetBSTR" (ByVal DatasetHandle As Integer, ByVal IndexField As String, ByVal options As Short, ByVal SelectorKey As String, <MarshalAs(UnmanagedType.LPStr)> ByRef R_SecondaryKey As String, <MarshalAs(UnmanagedType.LPStr)> ByRef R_PrimaryKey As String, ByRef R_RecordHandle As Integer) As Short
     ''' <summary>
     ''' Out keys come back through AnsiBStr. After the call, the marshaler converts whatever string
     ''' the library leaves there back into the .NET variable. Options takes the X constants above.
@@ -345,7 +346,7 @@ Module VsamExNet
     '  ByVal FieldToFetch as string,
     '  ByVal Element as short,
     '  ByRef R_FieldData as string ) as Short
-    Public Declare Function VsamFetchFieldAsString Lib "Vsamex.dll" Alias "VsamFetchFieldAsStringBSTR" (ByVal DatasetHandle As Integer, ByVal Record As Integer, ByVal FieldToFetch As String, ByVal Element As Short, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef R_FieldData As String) As Short
+    Public Declare Function VsamFetchFieldAsString Lib "Vsamex.dll" Alias "VsamFetchFieldAsStringBSTR" (ByVal DatasetHandle As Integer, ByVal Record As Integer, ByVal FieldToFetch As String, ByVal Element As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef R_FieldData As String) As Short
 
     'VsamFetchCsv(
     '  ByVal DatasetHandle as Long,
@@ -446,15 +447,15 @@ Module VsamExNet
     Public Declare Function VsamReturnCode Lib "Vsamex.dll" Alias "VsamReturnCodeBSTR" (ByVal FunctionReturnCode As Short) As String
 
     ''' <summary>
-    ''' The Ex form returns a status Short and passes the text back through a ByRef BSTR, so a
+    ''' The Ex form returns a status Short and passes the text back through a ByRef string, so a
     ''' failed lookup can be told apart from empty text. VsamReturnCode returns the text alone.
     ''' </summary>
-    Public Declare Function VsamReturnCodeEx Lib "Vsamex.dll" Alias "VsamReturnCodeExBSTR" (ByVal FunctionReturnCode As Short, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef R_ReturnCodeText As String) As Short
+    Public Declare Function VsamReturnCodeEx Lib "Vsamex.dll" Alias "VsamReturnCodeExBSTR" (ByVal FunctionReturnCode As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef R_ReturnCodeText As String) As Short
     Public Declare Function VsamCb Lib "Vsamex.dll" Alias "VsamCbBSTR" (ByVal DatasetHandle As Integer) As String
     ''' <summary>
     ''' Same pattern as VsamReturnCodeEx, applied to the control-block text of an open handle.
     ''' </summary>
-    Public Declare Function VsamCbEx Lib "Vsamex.dll" Alias "VsamCbExBSTR" (ByVal DatasetHandle As Integer, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef R_ControlBlockText As String) As Short
+    Public Declare Function VsamCbEx Lib "Vsamex.dll" Alias "VsamCbExBSTR" (ByVal DatasetHandle As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef R_ControlBlockText As String) As Short
     'VsamGetFieldAttribute(
     '  ByVal DatasetHandle as Long,
     '  ByVal FieldName as string,
