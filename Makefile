@@ -2,7 +2,7 @@
 #   make test   builds everything and runs the tests under xvfb-run
 #   make run    starts the program on $DISPLAY, or under xvfb-run where none is set
 LIBDIR := $(CURDIR)/build
-STUBS := $(LIBDIR)/FldPack.DLL
+STUBS := $(LIBDIR)/FldPack.DLL $(LIBDIR)/VsamEx.dll $(LIBDIR)/Vsamex.dll
 NUGET := $(or $(NUGET_PACKAGES),$(HOME)/.nuget/packages)
 XUNIT := $(NUGET)/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 export LD_LIBRARY_PATH := $(LIBDIR)$(if $(LD_LIBRARY_PATH),:$(LD_LIBRARY_PATH))
@@ -16,6 +16,13 @@ stubs: $(STUBS)
 $(LIBDIR)/FldPack.DLL: stubs/FldPack.c
 	mkdir -p $(LIBDIR)
 	gcc -shared -fPIC -O2 -Wall -Wextra -o $@ $<
+
+$(LIBDIR)/VsamEx.dll: stubs/VsamEx.c
+	mkdir -p $(LIBDIR)
+	gcc -shared -fPIC -O2 -Wall -Wextra -o $@ $< -lsqlite3
+
+$(LIBDIR)/Vsamex.dll: $(LIBDIR)/VsamEx.dll
+	ln -sf VsamEx.dll $@
 
 test: all
 	xvfb-run -a mono $(XUNIT) tests/bin/Debug/net48/NetApp01.Tests.dll -parallel none -noshadow
