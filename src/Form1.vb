@@ -139,7 +139,7 @@ Public Class Form1
         rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int64", 1, txtData06.Text)
         If rc = 0 Then
             rc = VsamPut(hwmcb, txtKey.Text, hwmrec, 0)
-            rc = VsamFreeRec(hwmrec)
+            VsamFreeRec(hwmrec)
         End If
         rc = VsamReturnCodeEx(rc, ecode)
         txtStatus.Text = "Write " & ecode

@@ -8,7 +8,10 @@
  * that Mono frees. It holds no licence logic and encrypts nothing.
  */
 #define _GNU_SOURCE
+#include <errno.h>
+#include <math.h>
 #include <sqlite3.h>
+#include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -16,9 +19,10 @@
 
 enum {
     VIS_OK = 0, VIS_NOT_FOUND = 1, VIS_ACCESS_DENIED = 3, VIS_BAD_HANDLE = 4, VIS_BAD_FORMAT = 5,
-    VIS_BAD_FILE = 8, VIS_ALREADY_EXISTS = 9, VIS_DOS_ERROR = 13
+    VIS_BAD_FILE = 8, VIS_ALREADY_EXISTS = 9, VIS_DOS_ERROR = 13, VIS_DATA_VALIDITY_CHECK = 15
 };
 enum { READ_ONLY = 0, READ_ONLY_SHARED = 2 };
+enum { XLOOKUP = 1, XNEXT = 2, XPREVIOUS = 4 };
 
 /* The description beside each VIS_ constant; 27 to 29 have none. */
 static const char *const texts[] = {
@@ -66,17 +70,38 @@ static const char schema[] =
     "CREATE TABLE records(key TEXT PRIMARY KEY);"
     "CREATE TABLE vals(key TEXT, fldno INTEGER, value, PRIMARY KEY(key, fldno));";
 
-/* An open dataset. */
+/* An open dataset, and its position in key order: before the first key (at -1), after the last
+ * (at 1), or at key (at 0). */
 typedef struct dataset {
     int handle;
     sqlite3 *db;
     char *name;
     short mode;
+    int at;
+    char *key;
     struct dataset *next;
 } dataset;
 
+/* A field's value in a record, of the field's type; type 0 where the field is unset. */
+typedef struct {
+    char type;
+    sqlite3_int64 i;
+    double d;
+    char *s;
+} value;
+
+/* A record handle's values, by field number from 1. */
+typedef struct record {
+    int handle;
+    int n;
+    value *v;
+    struct record *next;
+} record;
+
 static dataset *datasets;
 static int last_handle;
+static record *records;
+static int last_record;
 
 static dataset *find(int handle)
 {
@@ -106,6 +131,93 @@ static sqlite3_stmt *prep(sqlite3 *db, const char *sql, const char *text)
     if (st && text)
         sqlite3_bind_text(st, 1, text, -1, SQLITE_TRANSIENT);
     return st;
+}
+
+/* Runs sql, with text bound to its first parameter; nonzero where it went through. */
+static int run(sqlite3 *db, const char *sql, const char *text)
+{
+    sqlite3_stmt *st = prep(db, sql, text);
+    int ok = sqlite3_step(st) == SQLITE_DONE;
+    sqlite3_finalize(st);
+    return ok;
+}
+
+static record *find_record(int handle)
+{
+    record *r = records;
+    while (r && r->handle != handle)
+        r = r->next;
+    return r;
+}
+
+static record *new_record(void)
+{
+    record *r = calloc(1, sizeof *r);
+    r->handle = ++last_record;
+    r->next = records;
+    records = r;
+    return r;
+}
+
+/* Sets the value of field fldno in the record. */
+static void set(record *r, int fldno, value v)
+{
+    if (fldno > r->n) {
+        r->v = realloc(r->v, fldno * sizeof *r->v);
+        memset(r->v + r->n, 0, (fldno - r->n) * sizeof *r->v);
+        r->n = fldno;
+    }
+    free(r->v[fldno - 1].s);
+    r->v[fldno - 1] = v;
+}
+
+/* The number of the dataset's field of that name, and its type in *type; 0 where there is none. */
+static int field(dataset *d, const char *name, char *type)
+{
+    sqlite3_stmt *st = prep(d->db, "SELECT fldno, type FROM fields WHERE name = ?", name);
+    int fldno = 0;
+    if (sqlite3_step(st) == SQLITE_ROW) {
+        fldno = sqlite3_column_int(st, 0);
+        *type = (char)sqlite3_column_text(st, 1)[0];
+    }
+    sqlite3_finalize(st);
+    return fldno;
+}
+
+/* Reads text as a value of v's type; zero where it is not one, or is out of the type's range. */
+static int parse(value *v, const char *text)
+{
+    char *end;
+    errno = 0;
+    if (v->type == '$') {
+        v->s = strdup(text);
+        return 1;
+    }
+    if (v->type == '!' || v->type == '#') {
+        v->d = v->type == '!' ? strtof(text, &end) : strtod(text, &end);
+        return !*end && !errno && isfinite(v->d);
+    }
+    v->i = strtoll(text, &end, 10);
+    sqlite3_int64 max = v->type == '%' ? INT16_MAX : v->type == '&' ? INT32_MAX : INT64_MAX;
+    return !*end && !errno && v->i <= max && v->i >= -max - 1;
+}
+
+/* The value as the shortest text that reads back as the same value; empty where it is unset. */
+static char *format(const value *v)
+{
+    char text[32] = "";
+    if (v->type == '$')
+        return strdup(v->s);
+    if (v->type == '!' || v->type == '#') {
+        for (int digits = 1; digits <= 17; digits++) {
+            snprintf(text, sizeof text, "%.*g", digits, v->d);
+            if (v->type == '!' ? strtof(text, NULL) == (float)v->d : strtod(text, NULL) == v->d)
+                break;
+        }
+    } else if (v->type) {
+        snprintf(text, sizeof text, "%lld", (long long)v->i);
+    }
+    return strdup(text);
 }
 
 /* Opens the dataset file in *db: VIS_NOT_FOUND where there is none, VIS_BAD_FILE where it is
@@ -159,6 +271,7 @@ short VsamOpen(const char *name, short mode, int *handle, const char *licence_ke
     d->db = db;
     d->name = strdup(name);
     d->mode = mode;
+    d->at = -1;
     d->next = datasets;
     datasets = d;
     *handle = d->handle;
@@ -201,6 +314,7 @@ short VsamClose(int handle)
     *p = d->next;
     sqlite3_close(d->db);
     free(d->name);
+    free(d->key);
     free(d);
     return VIS_OK;
 }
@@ -244,4 +358,170 @@ short VsamCbExBSTR(int handle, char **text)
     free(*text);
     *text = cb;
     return VIS_OK;
+}
+
+short VsamStoreFieldFromStringBSTR(int handle, int *rec, const char *name, short element, char **text)
+{
+    (void)element;
+    dataset *d = find(handle);
+    if (!d)
+        return VIS_BAD_HANDLE;
+    value v = { 0 };
+    int fldno = field(d, name, &v.type);
+    if (!fldno)
+        return VIS_BAD_FORMAT;
+    record *r = *rec ? find_record(*rec) : new_record();
+    if (!r)
+        return VIS_BAD_HANDLE;
+    *rec = r->handle;
+    if (!**text)
+        return VIS_OK;
+    if (!parse(&v, *text))
+        return VIS_DATA_VALIDITY_CHECK;
+    set(r, fldno, v);
+    return VIS_OK;
+}
+
+short VsamPut(int handle, const char *key, int rec, short update_mode)
+{
+    (void)update_mode;
+    dataset *d = find(handle);
+    record *r = find_record(rec);
+    if (!d || !r)
+        return VIS_BAD_HANDLE;
+    if (read_only(d))
+        return VIS_ACCESS_DENIED;
+    if (!*key)
+        return VIS_BAD_FORMAT;
+    sqlite3_exec(d->db, "BEGIN", NULL, NULL, NULL);
+    int ok = run(d->db, "INSERT OR IGNORE INTO records VALUES(?)", key)
+             && run(d->db, "DELETE FROM vals WHERE key = ?", key);
+    for (int i = 0; ok && i < r->n; i++) {
+        value *v = &r->v[i];
+        if (!v->type)
+            continue;
+        sqlite3_stmt *st = prep(d->db, "INSERT INTO vals VALUES(?, ?, ?)", key);
+        sqlite3_bind_int(st, 2, i + 1);
+        if (v->type == '$')
+            sqlite3_bind_text(st, 3, v->s, -1, SQLITE_TRANSIENT);
+        else if (v->type == '!' || v->type == '#')
+            sqlite3_bind_double(st, 3, v->d);
+        else
+            sqlite3_bind_int64(st, 3, v->i);
+        ok = sqlite3_step(st) == SQLITE_DONE;
+        sqlite3_finalize(st);
+    }
+    sqlite3_exec(d->db, ok ? "COMMIT" : "ROLLBACK", NULL, NULL, NULL);
+    return ok ? VIS_OK : VIS_DOS_ERROR;
+}
+
+short VsamFreeRec(int rec)
+{
+    record **p = &records;
+    while (*p && (*p)->handle != rec)
+        p = &(*p)->next;
+    record *r = *p;
+    if (!r)
+        return VIS_BAD_HANDLE;
+    *p = r->next;
+    for (int i = 0; i < r->n; i++)
+        free(r->v[i].s);
+    free(r->v);
+    free(r);
+    return VIS_OK;
+}
+
+short VsamBOF(int handle, const char *index)
+{
+    (void)index;
+    dataset *d = find(handle);
+    if (!d)
+        return VIS_BAD_HANDLE;
+    d->at = -1;
+    return VIS_OK;
+}
+
+short VsamEOF(int handle, const char *index)
+{
+    (void)index;
+    dataset *d = find(handle);
+    if (!d)
+        return VIS_BAD_HANDLE;
+    d->at = 1;
+    return VIS_OK;
+}
+
+short VsamGetBSTR(int handle, const char *index, short options, const char *selector, char **secondary,
+                  char **primary, int *rec)
+{
+    (void)index;
+    dataset *d = find(handle);
+    if (!d)
+        return VIS_BAD_HANDLE;
+    const char *sql;
+    if (options & XLOOKUP)
+        sql = "SELECT key FROM records WHERE key = ?1";
+    else if (options & XNEXT)
+        sql = "SELECT key FROM records WHERE ?2 < 0 OR ?2 = 0 AND key > ?1 ORDER BY key LIMIT 1";
+    else if (options & XPREVIOUS)
+        sql = "SELECT key FROM records WHERE ?2 > 0 OR ?2 = 0 AND key < ?1 ORDER BY key DESC LIMIT 1";
+    else
+        return VIS_BAD_FORMAT;
+    sqlite3_stmt *st = prep(d->db, sql, options & XLOOKUP ? selector : d->key);
+    sqlite3_bind_int(st, 2, d->at);
+    if (sqlite3_step(st) != SQLITE_ROW) {
+        sqlite3_finalize(st);
+        return VIS_NOT_FOUND;
+    }
+    free(d->key);
+    d->key = strdup((const char *)sqlite3_column_text(st, 0));
+    d->at = 0;
+    sqlite3_finalize(st);
+    record *r = new_record();
+    st = prep(d->db, "SELECT fldno, type, value FROM vals JOIN fields USING (fldno) WHERE key = ?", d->key);
+    while (sqlite3_step(st) == SQLITE_ROW) {
+        value v = { .type = (char)sqlite3_column_text(st, 1)[0] };
+        if (v.type == '$')
+            v.s = strdup((const char *)sqlite3_column_text(st, 2));
+        else if (v.type == '!' || v.type == '#')
+            v.d = sqlite3_column_double(st, 2);
+        else
+            v.i = sqlite3_column_int64(st, 2);
+        set(r, sqlite3_column_int(st, 0), v);
+    }
+    sqlite3_finalize(st);
+    give(secondary, "");
+    give(primary, d->key);
+    *rec = r->handle;
+    return VIS_OK;
+}
+
+short VsamFetchFieldAsStringBSTR(int handle, int rec, const char *name, short element, char **text)
+{
+    (void)element;
+    dataset *d = find(handle);
+    record *r = find_record(rec);
+    if (!d || !r)
+        return VIS_BAD_HANDLE;
+    char type;
+    int fldno = field(d, name, &type);
+    if (!fldno)
+        return VIS_BAD_FORMAT;
+    free(*text);
+    *text = fldno <= r->n ? format(&r->v[fldno - 1]) : strdup("");
+    return VIS_OK;
+}
+
+short VsamDelete(int handle, const char *key)
+{
+    dataset *d = find(handle);
+    if (!d)
+        return VIS_BAD_HANDLE;
+    if (read_only(d))
+        return VIS_ACCESS_DENIED;
+    if (!run(d->db, "DELETE FROM records WHERE key = ?", key))
+        return VIS_DOS_ERROR;
+    if (!sqlite3_changes(d->db))
+        return VIS_NOT_FOUND;
+    return run(d->db, "DELETE FROM vals WHERE key = ?", key) ? VIS_OK : VIS_DOS_ERROR;
 }
