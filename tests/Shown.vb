@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -34,3 +35,32 @@ Module Shown
     End Function
 
 End Module
+
+''' <summary>
+''' Form1 shown, with txtFile naming a dataset in a new temporary folder, which Dispose closes and
+''' deletes. Click gives back the status line that a button leaves.
+''' </summary>
+Public MustInherit Class DatasetInAFolder
+    Implements IDisposable
+
+    Protected ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Protected ReadOnly dataset As String = Path.Combine(folder, "test.vod")
+    Protected ReadOnly form As Form1 = ShowForm1()
+
+    Sub New()
+        Directory.CreateDirectory(folder)
+        form.txtFile.Text = dataset
+    End Sub
+
+    Protected Function Click(button As Button) As String
+        button.PerformClick()
+        Return form.txtStatus.Text
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        form.cmdClose.PerformClick()
+        form.Dispose()
+        Directory.Delete(folder, True)
+    End Sub
+
+End Class

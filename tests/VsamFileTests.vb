@@ -8,21 +8,7 @@ Imports Xunit
 ''' its own temporary folder.
 ''' </summary>
 Public Class VsamFileTests
-    Implements IDisposable
-
-    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-    Private ReadOnly dataset As String = Path.Combine(folder, "test.vod")
-    Private ReadOnly form As Form1 = ShowForm1()
-
-    Sub New()
-        Directory.CreateDirectory(folder)
-        form.txtFile.Text = dataset
-    End Sub
-
-    Private Function Click(button As Button) As String
-        button.PerformClick()
-        Return form.txtStatus.Text
-    End Function
+    Inherits DatasetInAFolder
 
     <Fact>
     Sub CreateMakesTheDatasetOnceOnly()
@@ -77,12 +63,6 @@ Public Class VsamFileTests
         Assert.StartsWith("File: " & dataset & vbCrLf & "Access mode: 3" & vbCrLf & "Group size: 2048" & vbCrLf & "Records: 0" & vbCrLf &
                           "Field 1: String $ 20 L" & vbCrLf & "Field 2: Int16 % 6 R" & vbCrLf & "Field 3: Int32 & 11 R" & vbCrLf &
                           "Field 4: Float32 ! 20 R" & vbCrLf & "Field 5: Float64 # 20 R" & vbCrLf & "Field 6: Int64 @ 20 R" & vbCrLf, text)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        form.cmdClose.PerformClick()
-        form.Dispose()
-        Directory.Delete(folder, True)
     End Sub
 
 End Class

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -7,27 +6,18 @@ Imports Xunit
 ''' temporary folder: Write, Read, the four browse buttons and Delete.
 ''' </summary>
 Public Class VsamRecordTests
-    Implements IDisposable
+    Inherits DatasetInAFolder
 
     Private Const Ok As String = "Function completed successfully"
     Private Const NotFound As String = "Record not found"
-    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-    Private ReadOnly form As Form1 = ShowForm1()
 
     Sub New()
-        Directory.CreateDirectory(folder)
-        form.txtFile.Text = Path.Combine(folder, "records.vod")
         form.cmdCreate.PerformClick()
         form.cmdOpen.PerformClick()
     End Sub
 
     Private Function Boxes() As TextBox()
         Return {form.txtData01, form.txtData02, form.txtData03, form.txtData04, form.txtData05, form.txtData06}
-    End Function
-
-    Private Function Click(button As Button) As String
-        button.PerformClick()
-        Return form.txtStatus.Text
     End Function
 
     Private Function Write(key As String, ParamArray data As String()) As String
@@ -112,12 +102,6 @@ Public Class VsamRecordTests
     Sub WriteOnADatasetThatIsNotOpenIsABadHandle()
         Click(form.cmdClose)
         Assert.Equal("Write Bad file handle", Write("k1", "Ann"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        form.cmdClose.PerformClick()
-        form.Dispose()
-        Directory.Delete(folder, True)
     End Sub
 
 End Class
