@@ -37,6 +37,13 @@ int64_t P_SET_DLMS(char **am, char **vm, char **svm)
     return 0;
 }
 
+static void drop(list *l)
+{
+    for (size_t i = 0; i < l->n; i++)
+        free(l->e[i]);
+    free(l->e);
+}
+
 static list split(const char *s, const char *d)
 {
     list l = { 0, NULL };
@@ -68,18 +75,10 @@ static char *join(list *l, const char *d)
         size_t el = strlen(l->e[i]);
         memcpy(p, l->e[i], el);
         p += el;
-        free(l->e[i]);
     }
     *p = '\0';
-    free(l->e);
+    drop(l);
     return out;
-}
-
-static void drop(list *l)
-{
-    for (size_t i = 0; i < l->n; i++)
-        free(l->e[i]);
-    free(l->e);
 }
 
 /* Puts s into the list before index at, from 0. */

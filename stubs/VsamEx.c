@@ -184,6 +184,12 @@ static int field(dataset *d, const char *name, char *type)
     return fldno;
 }
 
+/* Whether a field of that type holds a floating-point number: ! single, # double. */
+static int real(char type)
+{
+    return type == '!' || type == '#';
+}
+
 /* Reads text as a value of v's type; zero where it is not one, or is out of the type's range. */
 static int parse(value *v, const char *text)
 {
@@ -193,7 +199,7 @@ static int parse(value *v, const char *text)
         v->s = strdup(text);
         return 1;
     }
-    if (v->type == '!' || v->type == '#') {
+    if (real(v->type)) {
         v->d = v->type == '!' ? strtof(text, &end) : strtod(text, &end);
         return !*end && !errno && isfinite(v->d);
     }
@@ -208,7 +214,7 @@ static char *format(const value *v)
     char text[32] = "";
     if (v->type == '$')
         return strdup(v->s);
-    if (v->type == '!' || v->type == '#') {
+    if (real(v->type)) {
         for (int digits = 1; digits <= 17; digits++) {
             snprintf(text, sizeof text, "%.*g", digits, v->d);
             if (v->type == '!' ? strtof(text, NULL) == (float)v->d : strtod(text, NULL) == v->d)
@@ -404,7 +410,7 @@ short VsamPut(int handle, const char *key, int rec, short update_mode)
         sqlite3_bind_int(st, 2, i + 1);
         if (v->type == '$')
             sqlite3_bind_text(st, 3, v->s, -1, SQLITE_TRANSIENT);
-        else if (v->type == '!' || v->type == '#')
+        else if (real(v->type))
             sqlite3_bind_double(st, 3, v->d);
         else
             sqlite3_bind_int64(st, 3, v->i);
@@ -483,7 +489,7 @@ short VsamGetBSTR(int handle, const char *index, short options, const char *sele
         value v = { .type = (char)sqlite3_column_text(st, 1)[0] };
         if (v.type == '$')
             v.s = strdup((const char *)sqlite3_column_text(st, 2));
-        else if (v.type == '!' || v.type == '#')
+        else if (real(v.type))
             v.d = sqlite3_column_double(st, 2);
         else
             v.i = sqlite3_column_int64(st, 2);
