@@ -5,7 +5,7 @@ Public Class Form1
 
     ''' <summary>
     ''' Handle of the open file, shared by every record handler; cmdInfo treats 0 as no open file,
-    ''' and cmdCreate puts it back to 0 after its close.
+    ''' and cmdCreate and cmdClose put it back to 0 after their close.
     ''' </summary>
     Private hwmcb As Integer = 0
 
@@ -89,6 +89,7 @@ Public Class Form1
         Dim ecode As String = ""
 
         rc = VsamClose(hwmcb)
+        hwmcb = 0
         rc = VsamReturnCodeEx(rc, ecode)
         txtStatus.Text = "Close " & ecode
     End Sub
@@ -130,17 +131,17 @@ Public Class Form1
         Dim ecode As String = ""
 
         ' The six store calls build one record handle, which VsamPut writes under the key in
-        ' txtKey and VsamFreeRec then releases.
+        ' txtKey and VsamFreeRec then releases. The first store that fails stops the write.
         rc = VsamStoreFieldFromString(hwmcb, hwmrec, "String", 1, txtData01.Text)
-        rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
-        rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
-        rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float32", 1, txtData04.Text)
-        rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float64", 1, txtData05.Text)
-        rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int64", 1, txtData06.Text)
+        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
+        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
+        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float32", 1, txtData04.Text)
+        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float64", 1, txtData05.Text)
+        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int64", 1, txtData06.Text)
         If rc = 0 Then
             rc = VsamPut(hwmcb, txtKey.Text, hwmrec, 0)
-            VsamFreeRec(hwmrec)
         End If
+        VsamFreeRec(hwmrec)
         rc = VsamReturnCodeEx(rc, ecode)
         txtStatus.Text = "Write " & ecode
 

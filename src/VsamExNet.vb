@@ -4,10 +4,11 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' P/Invoke entry points for VsamEx.dll, plus the constants its calls take and return. Declare
-''' statements with no charset modifier marshal String as ANSI. Every ByRef String the library fills
-''' is tagged AnsiBStr to match the BSTR entry points named in each Alias, except on the calls that
-''' Form1 makes, which are tagged LPStr (a char pointer), the form that Mono marshals. Windows
-''' matches DLL file names case-insensitively, so VsamEx.dll and Vsamex.dll load the same library.
+''' statements with no charset modifier marshal String as ANSI. Every ByRef String the library fills,
+''' and every String it returns, is tagged AnsiBStr to match the BSTR entry points named in each
+''' Alias, except on the calls that Form1 makes, which are tagged LPStr (a char pointer), the form
+''' that Mono marshals. Windows matches DLL file names case-insensitively, so VsamEx.dll and
+''' Vsamex.dll load the same library.
 ''' </summary>
 Module VsamExNet
     'Return codes for VsamEx API functions
@@ -354,7 +355,7 @@ Module VsamExNet
     '  ByVal RecordHandle as Long,
     '  ByVal FieldsToFetch as string,
     '  ByVal FieldTypes as string ) as string
-    Public Declare Function VsamFetchCsv Lib "Vsamex.dll" Alias "VsamFetchCsvBSTR" (ByVal DatasetHandle As Integer, ByVal RecordKey As String, ByVal RecordHandle As Integer, ByVal FieldsToFetch As String, ByVal FieldTypes As String) As String
+    Public Declare Function VsamFetchCsv Lib "Vsamex.dll" Alias "VsamFetchCsvBSTR" (ByVal DatasetHandle As Integer, ByVal RecordKey As String, ByVal RecordHandle As Integer, ByVal FieldsToFetch As String, ByVal FieldTypes As String) As <MarshalAs(UnmanagedType.AnsiBStr)> String
     Public Declare Function VsamFreeRec Lib "Vsamex.dll" (ByVal RecordHandle As Integer) As Short
 #End Region
 
@@ -385,10 +386,10 @@ Module VsamExNet
     Public Declare Function VsamBatchCommit Lib "Vsamex.dll" (ByVal DatasetHandle As Integer) As Integer
     'VsamBatchErrors(
     '  ByVal DatasetHandle as Long) as string
-    Public Declare Function VsamBatchErrors Lib "Vsamex.dll" Alias "VsamBatchErrorsBSTR" (ByVal DatasetHandle As Integer) As String
+    Public Declare Function VsamBatchErrors Lib "Vsamex.dll" Alias "VsamBatchErrorsBSTR" (ByVal DatasetHandle As Integer) As <MarshalAs(UnmanagedType.AnsiBStr)> String
     'VsamBatchStatus(
     '  ByVal DatasetHandle as Long) as string
-    Public Declare Function VsamBatchStatus Lib "Vsamex.dll" Alias "VsamBatchStatusBSTR" (ByVal DatasetHandle As Integer) As String
+    Public Declare Function VsamBatchStatus Lib "Vsamex.dll" Alias "VsamBatchStatusBSTR" (ByVal DatasetHandle As Integer) As <MarshalAs(UnmanagedType.AnsiBStr)> String
 
     'VsamMovePtr(
     '  ByVal DatasetHandle as Long,
@@ -444,14 +445,14 @@ Module VsamExNet
     Public Declare Function VsamInfo Lib "Vsamex.dll" (ByVal DatasetHandle As Integer, ByRef VBISAMInfoStruct As VBISAMInfoStruct) As Short
     'VsamReturnCode(
     '  ByVal FunctionReturnCode as short ) as string
-    Public Declare Function VsamReturnCode Lib "Vsamex.dll" Alias "VsamReturnCodeBSTR" (ByVal FunctionReturnCode As Short) As String
+    Public Declare Function VsamReturnCode Lib "Vsamex.dll" Alias "VsamReturnCodeBSTR" (ByVal FunctionReturnCode As Short) As <MarshalAs(UnmanagedType.AnsiBStr)> String
 
     ''' <summary>
     ''' The Ex form returns a status Short and passes the text back through a ByRef string, so a
     ''' failed lookup can be told apart from empty text. VsamReturnCode returns the text alone.
     ''' </summary>
     Public Declare Function VsamReturnCodeEx Lib "Vsamex.dll" Alias "VsamReturnCodeExBSTR" (ByVal FunctionReturnCode As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef R_ReturnCodeText As String) As Short
-    Public Declare Function VsamCb Lib "Vsamex.dll" Alias "VsamCbBSTR" (ByVal DatasetHandle As Integer) As String
+    Public Declare Function VsamCb Lib "Vsamex.dll" Alias "VsamCbBSTR" (ByVal DatasetHandle As Integer) As <MarshalAs(UnmanagedType.AnsiBStr)> String
     ''' <summary>
     ''' Same pattern as VsamReturnCodeEx, applied to the control-block text of an open handle.
     ''' </summary>
@@ -512,7 +513,7 @@ Module VsamExNet
     '  ByVal RecordHandle as Long,
     '  ByRef R_PrimaryKey as string,
     '  ByRef R_StringRecord as string ) as short
-    Public Declare Function VsamSnapRecord Lib "Vsamex.dll" Alias "VsamSnapRecordBSTR" (ByVal RecordHandle As Integer, ByVal PrimaryKey As String, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef StringRecord As String) As Short
+    Public Declare Function VsamSnapRecord Lib "Vsamex.dll" Alias "VsamSnapRecordBSTR" (ByVal RecordHandle As Integer, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef PrimaryKey As String, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef StringRecord As String) As Short
 #End Region
 #Region "Encrypt Data"
 
@@ -532,7 +533,7 @@ Module VsamExNet
     '      ByVal FieldList As string,	
     '      ByVal Options As Short,	
     '      ByVal Extra as string ) as String
-    Public Declare Function VsamReport Lib "Vsamex.dll" Alias "VsamReportBSTR" (ByVal DatasetHandle As Integer, ByVal PrimaryKey As String, ByVal RecordHandle As Integer, ByVal FieldList As String, ByVal options As Short, ByVal Extra As String) As String
+    Public Declare Function VsamReport Lib "Vsamex.dll" Alias "VsamReportBSTR" (ByVal DatasetHandle As Integer, ByVal PrimaryKey As String, ByVal RecordHandle As Integer, ByVal FieldList As String, ByVal options As Short, ByVal Extra As String) As <MarshalAs(UnmanagedType.AnsiBStr)> String
     '    vReportEx(
     '      ByVal DatasetHandle As long,	
     '      ByVal PrimaryKey as string,	

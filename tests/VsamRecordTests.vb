@@ -84,8 +84,9 @@ Public Class VsamRecordTests
 
     <Fact>
     Sub NumericBoxesTakeOnlyNumbersOfTheirTypeAndEmptyLeavesTheFieldUnset()
-        Assert.Equal("Write " & Ok, Write("k1", "Ann", "12x", "2147483648", "", "1e999", "7"))
+        Assert.Equal("Write " & Ok, Write("k1", "Ann", "", "", "", "", "7"))
         Assert.Equal({"Ann", "", "", "", "", "7"}, Read("k1"))
+        Assert.Equal("Write Data validity check. Optionally functions.", Write("k2", "Bob", "12x", "2", "3", "4", "5"))
         Assert.Equal("Write Data validity check. Optionally functions.", Write("k2", "Bob", "1", "2", "3", "4", "9223372036854775808"))
         Assert.Equal("Write Data validity check. Optionally functions.", Write("k2", "Bob", "1", "2", "3", "4", "five"))
         form.txtKey.Text = "k2"
