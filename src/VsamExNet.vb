@@ -7,7 +7,10 @@ Imports System.Runtime.InteropServices
 ''' statements with no charset modifier marshal String as ANSI. Every ByRef String the library fills,
 ''' and every String it returns, is tagged AnsiBStr to match the BSTR entry points named in each
 ''' Alias, except on the calls that Form1 makes, which are tagged LPStr (a char pointer), the form
-''' that Mono marshals. Windows matches DLL file names case-insensitively, so VsamEx.dll and
+''' that Mono marshals. A ByVal String is passed as a writable ANSI buffer (VBByRefStr), and the
+''' text the library writes there comes back in the caller's variable, at the length the caller
+''' gave it: so VsamRebuild's R_ResultsBuffer and VsamEncrypt's Result, which name no BSTR entry
+''' point, return their text. Windows matches DLL file names case-insensitively, so VsamEx.dll and
 ''' Vsamex.dll load the same library.
 ''' </summary>
 Module VsamExNet
