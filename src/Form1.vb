@@ -48,9 +48,9 @@ Public Class Form1
         ' Creates the file, then opens it only long enough to define the six fields and closes it
         ' again, so Open is still needed before writing.
         rc = VsamCreate(filename, recsize, typeinfo)
-        If rc = 0 Then
-            rc = VsamOpen(filename, &H1, hwmcb, password, typeinfo)
-            If rc = 0 Then
+        If rc = VIS_OK Then
+            rc = VsamOpen(filename, READ_WRITE, hwmcb, password, typeinfo)
+            If rc = VIS_OK Then
                 ' The field names given here are the names that the store and fetch calls look up,
                 ' so a rename must be made in all of them.
                 rc = VsamAddField(hwmcb, "String", "$", 1, False, 20, "L", ap)
@@ -79,7 +79,7 @@ Public Class Form1
         typeinfo = ""
         filename = txtFile.Text
         ' Uses the same password string as cmdCreate.
-        rc = VsamOpen(filename, 3, hwmcb, password, typeinfo)
+        rc = VsamOpen(filename, READ_WRITE_SHARED, hwmcb, password, typeinfo)
         rc = VsamReturnCodeEx(rc, ecode)
         txtStatus.Text = "Open " & ecode
     End Sub
@@ -112,7 +112,7 @@ Public Class Form1
 
         If hwmcb <> 0 Then
             rc = VsamCbEx(hwmcb, msg)
-            If rc = 0 Then
+            If rc = VIS_OK Then
                 msg = msg & "--- Info ---" & vbCrLf
                 msg = msg & vbCrLf
             End If
@@ -133,13 +133,13 @@ Public Class Form1
         ' The six store calls build one record handle, which VsamPut writes under the key in
         ' txtKey and VsamFreeRec then releases. The first store that fails stops the write.
         rc = VsamStoreFieldFromString(hwmcb, hwmrec, "String", 1, txtData01.Text)
-        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
-        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
-        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float32", 1, txtData04.Text)
-        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float64", 1, txtData05.Text)
-        If rc = 0 Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int64", 1, txtData06.Text)
-        If rc = 0 Then
-            rc = VsamPut(hwmcb, txtKey.Text, hwmrec, 0)
+        If rc = VIS_OK Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
+        If rc = VIS_OK Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
+        If rc = VIS_OK Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float32", 1, txtData04.Text)
+        If rc = VIS_OK Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Float64", 1, txtData05.Text)
+        If rc = VIS_OK Then rc = VsamStoreFieldFromString(hwmcb, hwmrec, "Int64", 1, txtData06.Text)
+        If rc = VIS_OK Then
+            rc = VsamPut(hwmcb, txtKey.Text, hwmrec, ADD_OR_REPLACE)
         End If
         VsamFreeRec(hwmrec)
         rc = VsamReturnCodeEx(rc, ecode)
@@ -161,9 +161,9 @@ Public Class Form1
         ' After VsamBOF the get uses the same mode value as cmdNext, so First is a reposition
         ' followed by one forward step.
         rc = VsamBOF(hwmcb, "%0")
-        If rc = 0 Then
-            rc = VsamGet(hwmcb, "%0", 2, foo, kdaparam, recs, hwmrec)
-            If rc = 0 Then
+        If rc = VIS_OK Then
+            rc = VsamGet(hwmcb, "%0", XNEXT, foo, kdaparam, recs, hwmrec)
+            If rc = VIS_OK Then
                 ' The key of the returned record replaces txtKey, so a following Delete or Write
                 ' acts on the record now shown.
                 txtKey.Text = recs
@@ -191,8 +191,8 @@ Public Class Form1
         recs = ""
         ecode = ""
         ' Same mode value as the step cmdLast takes after VsamEOF.
-        rc = VsamGet(hwmcb, "%0", 4, foo, kdaparam, recs, hwmrec)
-        If rc = 0 Then
+        rc = VsamGet(hwmcb, "%0", XPREVIOUS, foo, kdaparam, recs, hwmrec)
+        If rc = VIS_OK Then
             txtKey.Text = recs
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
@@ -220,8 +220,8 @@ Public Class Form1
         key = txtKey.Text
         ' Looks up the key typed in txtKey; on success txtKey is overwritten with the key the get
         ' returns.
-        rc = VsamGet(hwmcb, "%0", &H1, key, foo, recs, hwmrec)
-        If rc = 0 Then
+        rc = VsamGet(hwmcb, "%0", XLOOKUP, key, foo, recs, hwmrec)
+        If rc = VIS_OK Then
             txtKey.Text = recs
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
@@ -245,8 +245,8 @@ Public Class Form1
         kdaparam = ""
         recs = ""
         ecode = ""
-        rc = VsamGet(hwmcb, "%0", 2, foo, kdaparam, recs, hwmrec)
-        If rc = 0 Then
+        rc = VsamGet(hwmcb, "%0", XNEXT, foo, kdaparam, recs, hwmrec)
+        If rc = VIS_OK Then
             txtKey.Text = recs
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
@@ -274,9 +274,9 @@ Public Class Form1
         ' After VsamEOF the get uses the same mode value as cmdPrevious, so Last is a reposition
         ' followed by one backward step.
         rc = VsamEOF(hwmcb, "%0")
-        If rc = 0 Then
-            rc = VsamGet(hwmcb, "%0", 4, foo, kdaparam, recs, hwmrec)
-            If rc = 0 Then
+        If rc = VIS_OK Then
+            rc = VsamGet(hwmcb, "%0", XPREVIOUS, foo, kdaparam, recs, hwmrec)
+            If rc = VIS_OK Then
                 txtKey.Text = recs
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
