@@ -34,31 +34,31 @@ Public Class Form1
     End Sub
 
     Private Sub cmdCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreate.Click
-        Dim ap, rc As Int16
+        Dim fldno, rc As Int16
         Dim recsize As Int32
-        Dim filename, password, typeinfo As String
+        Dim filename, password, encryptkey As String
         Dim ecode As String = ""
 
-        ap = 0
+        fldno = 0
         recsize = 2048
 
         filename = txtFile.Text
         password = "VSAM_PASSWORD_PLACEHOLDER"
-        typeinfo = ""
+        encryptkey = ""
         ' Creates the file, then opens it only long enough to define the six fields and closes it
         ' again, so Open is still needed before writing.
-        rc = VsamCreate(filename, recsize, typeinfo)
+        rc = VsamCreate(filename, recsize, encryptkey)
         If rc = VIS_OK Then
-            rc = VsamOpen(filename, READ_WRITE, hwmcb, password, typeinfo)
+            rc = VsamOpen(filename, READ_WRITE, hwmcb, password, encryptkey)
             If rc = VIS_OK Then
                 ' The field names given here are the names that the store and fetch calls look up,
                 ' so a rename must be made in all of them.
-                rc = VsamAddField(hwmcb, "String", "$", 1, False, 20, "L", ap)
-                rc = VsamAddField(hwmcb, "Int16", "%", 1, False, 6, "R", ap)
-                rc = VsamAddField(hwmcb, "Int32", "&", 1, False, 11, "R", ap)
-                rc = VsamAddField(hwmcb, "Float32", "!", 1, False, 20, "R", ap)
-                rc = VsamAddField(hwmcb, "Float64", "#", 1, False, 20, "R", ap)
-                rc = VsamAddField(hwmcb, "Int64", "@", 1, False, 20, "R", ap)
+                rc = VsamAddField(hwmcb, "String", "$", 1, False, 20, "L", fldno)
+                rc = VsamAddField(hwmcb, "Int16", "%", 1, False, 6, "R", fldno)
+                rc = VsamAddField(hwmcb, "Int32", "&", 1, False, 11, "R", fldno)
+                rc = VsamAddField(hwmcb, "Float32", "!", 1, False, 20, "R", fldno)
+                rc = VsamAddField(hwmcb, "Float64", "#", 1, False, 20, "R", fldno)
+                rc = VsamAddField(hwmcb, "Int64", "@", 1, False, 20, "R", fldno)
                 rc = VsamClose(hwmcb)
                 hwmcb = 0
             End If
@@ -71,15 +71,15 @@ Public Class Form1
 
     Private Sub cmdOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOpen.Click
         Dim rc As Int16 = 0
-        Dim filename, password, typeinfo As String
+        Dim filename, password, encryptkey As String
         Dim ecode As String = ""
 
         filename = ""
         password = "VSAM_PASSWORD_PLACEHOLDER"
-        typeinfo = ""
+        encryptkey = ""
         filename = txtFile.Text
         ' Uses the same password string as cmdCreate.
-        rc = VsamOpen(filename, READ_WRITE_SHARED, hwmcb, password, typeinfo)
+        rc = VsamOpen(filename, READ_WRITE_SHARED, hwmcb, password, encryptkey)
         rc = VsamReturnCodeEx(rc, ecode)
         txtStatus.Text = "Open " & ecode
     End Sub
@@ -150,23 +150,23 @@ Public Class Form1
     Private Sub cmdFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFirst.Click
         Dim hwmrec As Int32 = 0
         Dim rc As Int16
-        Dim kdaparam, recs, ecode As String
-        Dim foo As String
+        Dim secondarykey, primarykey, ecode As String
+        Dim selectorkey As String
 
-        foo = ""
-        kdaparam = ""
-        recs = ""
+        selectorkey = ""
+        secondarykey = ""
+        primarykey = ""
         ecode = ""
 
         ' After VsamBOF the get uses the same mode value as cmdNext, so First is a reposition
         ' followed by one forward step.
         rc = VsamBOF(hwmcb, "%0")
         If rc = VIS_OK Then
-            rc = VsamGet(hwmcb, "%0", XNEXT, foo, kdaparam, recs, hwmrec)
+            rc = VsamGet(hwmcb, "%0", XNEXT, selectorkey, secondarykey, primarykey, hwmrec)
             If rc = VIS_OK Then
                 ' The key of the returned record replaces txtKey, so a following Delete or Write
                 ' acts on the record now shown.
-                txtKey.Text = recs
+                txtKey.Text = primarykey
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
@@ -183,17 +183,17 @@ Public Class Form1
     Private Sub cmdPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrevious.Click
         Dim hwmrec As Int32 = 0
         Dim rc As Int16
-        Dim kdaparam, recs, ecode As String
-        Dim foo As String
+        Dim secondarykey, primarykey, ecode As String
+        Dim selectorkey As String
 
-        foo = ""
-        kdaparam = ""
-        recs = ""
+        selectorkey = ""
+        secondarykey = ""
+        primarykey = ""
         ecode = ""
         ' Same mode value as the step cmdLast takes after VsamEOF.
-        rc = VsamGet(hwmcb, "%0", XPREVIOUS, foo, kdaparam, recs, hwmrec)
+        rc = VsamGet(hwmcb, "%0", XPREVIOUS, selectorkey, secondarykey, primarykey, hwmrec)
         If rc = VIS_OK Then
-            txtKey.Text = recs
+            txtKey.Text = primarykey
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
@@ -209,20 +209,20 @@ Public Class Form1
     Private Sub cmdRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRead.Click
         Dim hwmrec As Int32 = 0
         Dim rc As Int16
-        Dim key, recs, ecode As String
-        Dim foo As String
+        Dim key, primarykey, ecode As String
+        Dim secondarykey As String
 
         key = ""
-        foo = ""
-        recs = ""
+        secondarykey = ""
+        primarykey = ""
         ecode = ""
 
         key = txtKey.Text
         ' Looks up the key typed in txtKey; on success txtKey is overwritten with the key the get
         ' returns.
-        rc = VsamGet(hwmcb, "%0", XLOOKUP, key, foo, recs, hwmrec)
+        rc = VsamGet(hwmcb, "%0", XLOOKUP, key, secondarykey, primarykey, hwmrec)
         If rc = VIS_OK Then
-            txtKey.Text = recs
+            txtKey.Text = primarykey
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
@@ -238,16 +238,16 @@ Public Class Form1
     Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         Dim hwmrec As Int32 = 0
         Dim rc As Int16
-        Dim kdaparam, recs, ecode As String
-        Dim foo As String
+        Dim secondarykey, primarykey, ecode As String
+        Dim selectorkey As String
 
-        foo = ""
-        kdaparam = ""
-        recs = ""
+        selectorkey = ""
+        secondarykey = ""
+        primarykey = ""
         ecode = ""
-        rc = VsamGet(hwmcb, "%0", XNEXT, foo, kdaparam, recs, hwmrec)
+        rc = VsamGet(hwmcb, "%0", XNEXT, selectorkey, secondarykey, primarykey, hwmrec)
         If rc = VIS_OK Then
-            txtKey.Text = recs
+            txtKey.Text = primarykey
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
             rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)
@@ -263,21 +263,21 @@ Public Class Form1
     Private Sub cmdLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLast.Click
         Dim hwmrec As Int32 = 0
         Dim rc As Int16
-        Dim kdaparam, recs, ecode As String
-        Dim foo As String
+        Dim secondarykey, primarykey, ecode As String
+        Dim selectorkey As String
 
-        foo = ""
-        kdaparam = ""
-        recs = ""
+        selectorkey = ""
+        secondarykey = ""
+        primarykey = ""
         ecode = ""
 
         ' After VsamEOF the get uses the same mode value as cmdPrevious, so Last is a reposition
         ' followed by one backward step.
         rc = VsamEOF(hwmcb, "%0")
         If rc = VIS_OK Then
-            rc = VsamGet(hwmcb, "%0", XPREVIOUS, foo, kdaparam, recs, hwmrec)
+            rc = VsamGet(hwmcb, "%0", XPREVIOUS, selectorkey, secondarykey, primarykey, hwmrec)
             If rc = VIS_OK Then
-                txtKey.Text = recs
+                txtKey.Text = primarykey
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "String", 1, txtData01.Text)
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int16", 1, txtData02.Text)
                 rc = VsamFetchFieldAsString(hwmcb, hwmrec, "Int32", 1, txtData03.Text)

@@ -301,7 +301,7 @@ Module VsamExNet
     '  ByVal FieldToStore as string,
     '  ByVal Element as short,
     '  ByVal FieldData as string) as short
-    Public Declare Function VsamStoreFieldFromString Lib "Vsamex.dll" Alias "VsamStoreFieldFromStringBSTR" (ByVal DatasetNumber As Integer, ByRef Record As Integer, ByVal FieldToStore As String, ByVal Element As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef FieldData As String) As Short
+    Public Declare Function VsamStoreFieldFromString Lib "Vsamex.dll" Alias "VsamStoreFieldFromStringBSTR" (ByVal DatasetHandle As Integer, ByRef Record As Integer, ByVal FieldToStore As String, ByVal Element As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef FieldData As String) As Short
     'VsamSetFieldToNull(
     '  ByVal DatasetHandle as Long,
     '  ByVal Record as Long,
