@@ -7,8 +7,6 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 Module FldPack
 
-    Private dummy As Integer
-
     Declare Function FP_Password Lib "FldPack.DLL" Alias "FP_Password" (<MarshalAs(UnmanagedType.LPStr)> ByRef Password As String) As Long
 
     ''' <summary>

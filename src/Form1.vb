@@ -1,5 +1,3 @@
-Imports VsamExNet
-Imports FldPack
 Public Class Form1
     Inherits System.Windows.Forms.Form
 
@@ -74,7 +72,6 @@ Public Class Form1
         Dim filename, password, encryptkey As String
         Dim ecode As String = ""
 
-        filename = ""
         password = "VSAM_PASSWORD_PLACEHOLDER"
         encryptkey = ""
         filename = txtFile.Text
@@ -212,7 +209,6 @@ Public Class Form1
         Dim key, primarykey, ecode As String
         Dim secondarykey As String
 
-        key = ""
         secondarykey = ""
         primarykey = ""
         ecode = ""
